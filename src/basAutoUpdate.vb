@@ -25,7 +25,11 @@ Module basAutoUpdate
 
         If verNew > verNow Then
             If MessageBox.Show("新しいバージョン " + verNew.ToString + " があります。(現在 " + verNow.ToString + ")" + vbCrLf + "ダウンロードページを開きますか？", "バージョンアップ確認", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes Then
-                Process.Start(strUpdateURL)
+                Try
+                    Process.Start(strUpdateURL)
+                Catch ex As Exception
+                    MessageBox.Show(ex.Message, "エラー", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                End Try
             End If
         Else
             MessageBox.Show("最新版です。(バージョン " + verNow.ToString + ")", "バージョンアップ確認", MessageBoxButtons.OK, MessageBoxIcon.Information)
