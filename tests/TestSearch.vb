@@ -86,7 +86,6 @@ Public Class TestSearch
         Put_Ini(ORCA_PORT)
         Using dlgAnswer As New DialogAnswer("試用")
             Dim frmTest As frmMain = Open_Main()
-            Search(frmTest, #10/1/2025#, #10/31/2025#, "")
             Search(frmTest, #1/1/2024#, #1/31/2024#, "")
             Assert.Equal(0, frmTest.dgvData.Rows.Count)
             Assert.Equal("検索結果  0件", frmTest.GroupBox2.Text)
