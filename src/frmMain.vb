@@ -244,13 +244,13 @@ Public Class frmMain
     Private Function Set_Data(ByVal strWWSQL As String) As Integer
         'データ取得
         Dim intRet As Integer
-        Dim cntKaisu() As Integer
-        Dim cntMine() As Integer
-        Dim cntKouhu() As Integer
-        Dim cntSyokuji() As Integer
-        Dim cntLiquid() As Integer
-        Dim cntTokusyoku() As Integer
-        Dim intKaisuColum As Integer
+        Dim cntAsa() As Integer
+        Dim cntHiru() As Integer
+        Dim cntYuu() As Integer
+        Dim cntAsaGoukei() As Integer
+        Dim cntYuuGoukei() As Integer
+        Dim cntHiruGoukei() As Integer
+        Dim intSyokujiKbn As Integer
         Dim intBi As Integer
 
         Dim cntIndex As Integer 'データグリッドのIndex
@@ -286,24 +286,24 @@ Public Class frmMain
         Cnt1 = 0
         intBi = 0
 
-        ReDim cntKaisu(4)
-        ReDim cntMine(4)
-        ReDim cntKouhu(4)
-        ReDim cntSyokuji(4)
-        ReDim cntLiquid(4)
-        ReDim cntTokusyoku(4)
+        ReDim cntAsa(4)
+        ReDim cntHiru(4)
+        ReDim cntYuu(4)
+        ReDim cntAsaGoukei(4)
+        ReDim cntYuuGoukei(4)
+        ReDim cntHiruGoukei(4)
 
         Try
             Windows.Forms.Cursor.Current = Cursors.WaitCursor
 
             '計設定
             For intCnt = 0 To 4
-                cntKaisu(intCnt) = 0
-                cntMine(intCnt) = 0
-                cntKouhu(intCnt) = 0
-                cntSyokuji(intCnt) = 0
-                cntLiquid(intCnt) = 0
-                cntTokusyoku(intCnt) = 0
+                cntAsa(intCnt) = 0
+                cntHiru(intCnt) = 0
+                cntYuu(intCnt) = 0
+                cntAsaGoukei(intCnt) = 0
+                cntYuuGoukei(intCnt) = 0
+                cntHiruGoukei(intCnt) = 0
             Next
 
             'グリッドを削除
@@ -364,31 +364,31 @@ Public Class frmMain
                         dgvData.Rows.Item(Cnt1).Cells(3).Value = strSex
                         dgvData.Rows.Item(Cnt1).Cells(4).Value = strSryym.Substring(0, 4) + "/" + strSryym.Substring(4, 2)
 
-                        dgvData.Rows.Item(Cnt1).Cells(5).Value = cntKaisu(0)
-                        dgvData.Rows.Item(Cnt1).Cells(6).Value = cntKaisu(1)
-                        dgvData.Rows.Item(Cnt1).Cells(7).Value = cntKaisu(2)
-                        dgvData.Rows.Item(Cnt1).Cells(8).Value = cntKaisu(3)
-                        dgvData.Rows.Item(Cnt1).Cells(9).Value = cntKaisu(4)
+                        dgvData.Rows.Item(Cnt1).Cells(5).Value = cntAsa(0)
+                        dgvData.Rows.Item(Cnt1).Cells(6).Value = cntAsa(1)
+                        dgvData.Rows.Item(Cnt1).Cells(7).Value = cntAsa(2)
+                        dgvData.Rows.Item(Cnt1).Cells(8).Value = cntAsa(3)
+                        dgvData.Rows.Item(Cnt1).Cells(9).Value = cntAsa(4)
 
-                        dgvData.Rows.Item(Cnt1).Cells(10).Value = cntMine(0)
-                        dgvData.Rows.Item(Cnt1).Cells(11).Value = cntMine(1)
-                        dgvData.Rows.Item(Cnt1).Cells(12).Value = cntMine(2)
-                        dgvData.Rows.Item(Cnt1).Cells(13).Value = cntMine(3)
-                        dgvData.Rows.Item(Cnt1).Cells(14).Value = cntMine(4)
+                        dgvData.Rows.Item(Cnt1).Cells(10).Value = cntHiru(0)
+                        dgvData.Rows.Item(Cnt1).Cells(11).Value = cntHiru(1)
+                        dgvData.Rows.Item(Cnt1).Cells(12).Value = cntHiru(2)
+                        dgvData.Rows.Item(Cnt1).Cells(13).Value = cntHiru(3)
+                        dgvData.Rows.Item(Cnt1).Cells(14).Value = cntHiru(4)
 
-                        dgvData.Rows.Item(Cnt1).Cells(15).Value = cntKouhu(0)
-                        dgvData.Rows.Item(Cnt1).Cells(16).Value = cntKouhu(1)
-                        dgvData.Rows.Item(Cnt1).Cells(17).Value = cntKouhu(2)
-                        dgvData.Rows.Item(Cnt1).Cells(18).Value = cntKouhu(3)
-                        dgvData.Rows.Item(Cnt1).Cells(19).Value = cntKouhu(4)
+                        dgvData.Rows.Item(Cnt1).Cells(15).Value = cntYuu(0)
+                        dgvData.Rows.Item(Cnt1).Cells(16).Value = cntYuu(1)
+                        dgvData.Rows.Item(Cnt1).Cells(17).Value = cntYuu(2)
+                        dgvData.Rows.Item(Cnt1).Cells(18).Value = cntYuu(3)
+                        dgvData.Rows.Item(Cnt1).Cells(19).Value = cntYuu(4)
 
                         intBi = intBi + 1
 
                         '計設定
                         For intCnt = 0 To 4
-                            cntKaisu(intCnt) = 0
-                            cntMine(intCnt) = 0
-                            cntKouhu(intCnt) = 0
+                            cntAsa(intCnt) = 0
+                            cntHiru(intCnt) = 0
+                            cntYuu(intCnt) = 0
                         Next
 
                         StrPtNum = basNpgsql.NpgsqlDataRdr("ptnum").ToString().Trim
@@ -405,32 +405,32 @@ Public Class frmMain
                     For intCnt = 1 To 31
 
                         strColum = "day_" + intCnt.ToString
-                        intKaisuColum = Integer.Parse(basNpgsql.NpgsqlDataRdr(strColum).ToString())
+                        intSyokujiKbn = Integer.Parse(basNpgsql.NpgsqlDataRdr(strColum).ToString())
                         strWork = basNpgsql.NpgsqlDataRdr("srycdtotal").ToString()
 
                         If strWork = "99999918" Then
                             '朝
-                            cntKaisu(0) = cntKaisu(0) + 1
-                            cntSyokuji(0) = cntSyokuji(0) + 1
+                            cntAsa(0) = cntAsa(0) + 1
+                            cntAsaGoukei(0) = cntAsaGoukei(0) + 1
 
-                            cntKaisu(intKaisuColum + 1) = cntKaisu(intKaisuColum + 1) + 1
-                            cntSyokuji(intKaisuColum + 1) = cntSyokuji(intKaisuColum + 1) + 1
+                            cntAsa(intSyokujiKbn + 1) = cntAsa(intSyokujiKbn + 1) + 1
+                            cntAsaGoukei(intSyokujiKbn + 1) = cntAsaGoukei(intSyokujiKbn + 1) + 1
 
                         ElseIf strWork = "99999919" Then
                             '昼
-                            cntMine(0) = cntMine(0) + 1
-                            cntTokusyoku(0) = cntTokusyoku(0) + 1
+                            cntHiru(0) = cntHiru(0) + 1
+                            cntHiruGoukei(0) = cntHiruGoukei(0) + 1
 
-                            cntMine(intKaisuColum + 1) = cntMine(intKaisuColum + 1) + 1
-                            cntTokusyoku(intKaisuColum + 1) = cntTokusyoku(intKaisuColum + 1) + 1
+                            cntHiru(intSyokujiKbn + 1) = cntHiru(intSyokujiKbn + 1) + 1
+                            cntHiruGoukei(intSyokujiKbn + 1) = cntHiruGoukei(intSyokujiKbn + 1) + 1
 
                         ElseIf strWork = "99999920" Then
                             '夕
-                            cntKouhu(0) = cntKouhu(0) + 1
-                            cntLiquid(0) = cntLiquid(0) + 1
+                            cntYuu(0) = cntYuu(0) + 1
+                            cntYuuGoukei(0) = cntYuuGoukei(0) + 1
 
-                            cntKouhu(intKaisuColum + 1) = cntKouhu(intKaisuColum + 1) + 1
-                            cntLiquid(intKaisuColum + 1) = cntLiquid(intKaisuColum + 1) + 1
+                            cntYuu(intSyokujiKbn + 1) = cntYuu(intSyokujiKbn + 1) + 1
+                            cntYuuGoukei(intSyokujiKbn + 1) = cntYuuGoukei(intSyokujiKbn + 1) + 1
 
                         End If
 
@@ -457,23 +457,23 @@ Public Class frmMain
                 dgvData.Rows.Item(Cnt1).Cells(3).Value = strSex
                 dgvData.Rows.Item(Cnt1).Cells(4).Value = strSryym.Substring(0, 4) + "/" + strSryym.Substring(4, 2)
 
-                dgvData.Rows.Item(Cnt1).Cells(5).Value = cntKaisu(0)
-                dgvData.Rows.Item(Cnt1).Cells(6).Value = cntKaisu(1)
-                dgvData.Rows.Item(Cnt1).Cells(7).Value = cntKaisu(2)
-                dgvData.Rows.Item(Cnt1).Cells(8).Value = cntKaisu(3)
-                dgvData.Rows.Item(Cnt1).Cells(9).Value = cntKaisu(4)
+                dgvData.Rows.Item(Cnt1).Cells(5).Value = cntAsa(0)
+                dgvData.Rows.Item(Cnt1).Cells(6).Value = cntAsa(1)
+                dgvData.Rows.Item(Cnt1).Cells(7).Value = cntAsa(2)
+                dgvData.Rows.Item(Cnt1).Cells(8).Value = cntAsa(3)
+                dgvData.Rows.Item(Cnt1).Cells(9).Value = cntAsa(4)
 
-                dgvData.Rows.Item(Cnt1).Cells(10).Value = cntMine(0)
-                dgvData.Rows.Item(Cnt1).Cells(11).Value = cntMine(1)
-                dgvData.Rows.Item(Cnt1).Cells(12).Value = cntMine(2)
-                dgvData.Rows.Item(Cnt1).Cells(13).Value = cntMine(3)
-                dgvData.Rows.Item(Cnt1).Cells(14).Value = cntMine(4)
+                dgvData.Rows.Item(Cnt1).Cells(10).Value = cntHiru(0)
+                dgvData.Rows.Item(Cnt1).Cells(11).Value = cntHiru(1)
+                dgvData.Rows.Item(Cnt1).Cells(12).Value = cntHiru(2)
+                dgvData.Rows.Item(Cnt1).Cells(13).Value = cntHiru(3)
+                dgvData.Rows.Item(Cnt1).Cells(14).Value = cntHiru(4)
 
-                dgvData.Rows.Item(Cnt1).Cells(15).Value = cntKouhu(0)
-                dgvData.Rows.Item(Cnt1).Cells(16).Value = cntKouhu(1)
-                dgvData.Rows.Item(Cnt1).Cells(17).Value = cntKouhu(2)
-                dgvData.Rows.Item(Cnt1).Cells(18).Value = cntKouhu(3)
-                dgvData.Rows.Item(Cnt1).Cells(19).Value = cntKouhu(4)
+                dgvData.Rows.Item(Cnt1).Cells(15).Value = cntYuu(0)
+                dgvData.Rows.Item(Cnt1).Cells(16).Value = cntYuu(1)
+                dgvData.Rows.Item(Cnt1).Cells(17).Value = cntYuu(2)
+                dgvData.Rows.Item(Cnt1).Cells(18).Value = cntYuu(3)
+                dgvData.Rows.Item(Cnt1).Cells(19).Value = cntYuu(4)
 
                 intBi = intBi + 1
 
@@ -485,23 +485,23 @@ Public Class frmMain
                 dgvData.Rows.Item(Cnt1).Cells(3).Value = ""
                 dgvData.Rows.Item(Cnt1).Cells(4).Value = ""
 
-                dgvData.Rows.Item(Cnt1).Cells(5).Value = cntSyokuji(0)
-                dgvData.Rows.Item(Cnt1).Cells(6).Value = cntSyokuji(1)
-                dgvData.Rows.Item(Cnt1).Cells(7).Value = cntSyokuji(2)
-                dgvData.Rows.Item(Cnt1).Cells(8).Value = cntSyokuji(3)
-                dgvData.Rows.Item(Cnt1).Cells(9).Value = cntSyokuji(4)
+                dgvData.Rows.Item(Cnt1).Cells(5).Value = cntAsaGoukei(0)
+                dgvData.Rows.Item(Cnt1).Cells(6).Value = cntAsaGoukei(1)
+                dgvData.Rows.Item(Cnt1).Cells(7).Value = cntAsaGoukei(2)
+                dgvData.Rows.Item(Cnt1).Cells(8).Value = cntAsaGoukei(3)
+                dgvData.Rows.Item(Cnt1).Cells(9).Value = cntAsaGoukei(4)
 
-                dgvData.Rows.Item(Cnt1).Cells(10).Value = cntTokusyoku(0)
-                dgvData.Rows.Item(Cnt1).Cells(11).Value = cntTokusyoku(1)
-                dgvData.Rows.Item(Cnt1).Cells(12).Value = cntTokusyoku(2)
-                dgvData.Rows.Item(Cnt1).Cells(13).Value = cntTokusyoku(3)
-                dgvData.Rows.Item(Cnt1).Cells(14).Value = cntTokusyoku(4)
+                dgvData.Rows.Item(Cnt1).Cells(10).Value = cntHiruGoukei(0)
+                dgvData.Rows.Item(Cnt1).Cells(11).Value = cntHiruGoukei(1)
+                dgvData.Rows.Item(Cnt1).Cells(12).Value = cntHiruGoukei(2)
+                dgvData.Rows.Item(Cnt1).Cells(13).Value = cntHiruGoukei(3)
+                dgvData.Rows.Item(Cnt1).Cells(14).Value = cntHiruGoukei(4)
 
-                dgvData.Rows.Item(Cnt1).Cells(15).Value = cntLiquid(0)
-                dgvData.Rows.Item(Cnt1).Cells(16).Value = cntLiquid(1)
-                dgvData.Rows.Item(Cnt1).Cells(17).Value = cntLiquid(2)
-                dgvData.Rows.Item(Cnt1).Cells(18).Value = cntLiquid(3)
-                dgvData.Rows.Item(Cnt1).Cells(19).Value = cntLiquid(4)
+                dgvData.Rows.Item(Cnt1).Cells(15).Value = cntYuuGoukei(0)
+                dgvData.Rows.Item(Cnt1).Cells(16).Value = cntYuuGoukei(1)
+                dgvData.Rows.Item(Cnt1).Cells(17).Value = cntYuuGoukei(2)
+                dgvData.Rows.Item(Cnt1).Cells(18).Value = cntYuuGoukei(3)
+                dgvData.Rows.Item(Cnt1).Cells(19).Value = cntYuuGoukei(4)
 
                 'グリッドを表示する
                 dgvData.Visible = True
