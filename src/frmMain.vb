@@ -251,7 +251,7 @@ Public Class frmMain
         Dim cntYuuGoukei() As Integer
         Dim cntHiruGoukei() As Integer
         Dim intSyokujiKbn As Integer
-        Dim intBi As Integer
+        Dim intKensu As Integer
 
         Dim cntIndex As Integer 'データグリッドのIndex
         Dim Cnt0 As Integer '読み込みカウント
@@ -284,7 +284,7 @@ Public Class frmMain
         intRet = 0
         Cnt0 = 0
         Cnt1 = 0
-        intBi = 0
+        intKensu = 0
 
         ReDim cntAsa(4)
         ReDim cntHiru(4)
@@ -382,7 +382,7 @@ Public Class frmMain
                         dgvData.Rows.Item(Cnt1).Cells(18).Value = cntYuu(3)
                         dgvData.Rows.Item(Cnt1).Cells(19).Value = cntYuu(4)
 
-                        intBi = intBi + 1
+                        intKensu = intKensu + 1
 
                         '計設定
                         For intCnt = 0 To 4
@@ -475,7 +475,7 @@ Public Class frmMain
                 dgvData.Rows.Item(Cnt1).Cells(18).Value = cntYuu(3)
                 dgvData.Rows.Item(Cnt1).Cells(19).Value = cntYuu(4)
 
-                intBi = intBi + 1
+                intKensu = intKensu + 1
 
                 Cnt1 = Cnt1 + 1
                 dgvData.Rows.Add()
@@ -510,7 +510,7 @@ Public Class frmMain
 
             End If
 
-            Me.GroupBox2.Text = "検索結果  " + intBi.ToString + "件"
+            Me.GroupBox2.Text = "検索結果  " + intKensu.ToString + "件"
 
             intRet = 0
 
