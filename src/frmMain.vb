@@ -61,7 +61,7 @@ Public Class frmMain
         Dim intRet As Integer
         Dim strDay1, strDay2 As String
 
-        Dim strSelectDate, strFromDate, strTorokuKa, strWhereDate As String
+        Dim strSelectDate, strFromDate, strWhereDate As String
         Dim strWWSQLSort As String
 
         Dim strWhereTorokuKa, strWhereSeiban As String
@@ -253,23 +253,18 @@ Public Class frmMain
         Dim intSyokujiKbn As Integer
         Dim intKensu As Integer
 
-        Dim cntIndex As Integer 'データグリッドのIndex
         Dim Cnt0 As Integer '読み込みカウント
         Dim Cnt1 As Integer 'データグリッドのカウント
-        Dim BredIndex As Integer 'ブレイク時のIndex
         Dim StrPtNum As String   '患者番号保存用
         Dim strName As String   '名前保存用領域
         Dim strKanaName As String   'フリガナ保存用領域
-        Dim strSkbyno As String   '作成日保存用領域
         Dim strSryym As String   '診療月保存用領域
 
         Dim strWork As String
-        Dim strCd As String
 
         Dim intCnt As Integer
 
         Dim intRow As Integer
-        Dim intCol As Integer
         Dim strSex As String
 
         Dim strColum As String
@@ -278,7 +273,6 @@ Public Class frmMain
         strName = ""
         strKanaName = ""
         strSex = ""
-        strSkbyno = ""
         strSryym = ""
 
         intRet = 0
