@@ -68,15 +68,15 @@ Public Class TestSearch
         Using dlgAnswer As New DialogAnswer("試用")
             Dim frmTest As frmMain = Open_Main()
             Search(frmTest, #10/1/2025#, #11/30/2025#, "02-外科")
-            Assert.Equal("00103,00103,合計：2件", Column0(frmTest, 2))
+            Assert.Equal("00103,00103,合計：2件", Column0(frmTest))
 
             frmTest.optKana.Checked = True
             Search(frmTest, #11/1/2025#, #11/30/2025#, "")
-            Assert.Equal("00012,00103,00001,合計：3件", Column0(frmTest, 2))
+            Assert.Equal("00012,00103,00001,合計：3件", Column0(frmTest))
 
             frmTest.optDegit.Checked = True
             Search(frmTest, #11/1/2025#, #11/30/2025#, "")
-            Assert.Equal("00001,00103,00012,合計：3件", Column0(frmTest, 2))
+            Assert.Equal("00001,00103,00012,合計：3件", Column0(frmTest))
             frmTest.Close()
         End Using
     End Sub
@@ -95,13 +95,13 @@ Public Class TestSearch
         End Using
     End Sub
 
-    Private Function Column0(ByVal frmTest As frmMain, ByVal intTotalCol As Integer) As String
+    Private Function Column0(ByVal frmTest As frmMain) As String
         '患者番号の列と合計行
         Dim lstCell As New List(Of String)
         For intRow As Integer = 0 To frmTest.dgvData.Rows.Count - 2
             lstCell.Add(Convert.ToString(frmTest.dgvData.Rows(intRow).Cells(0).Value))
         Next
-        lstCell.Add(Convert.ToString(frmTest.dgvData.Rows(frmTest.dgvData.Rows.Count - 1).Cells(intTotalCol).Value))
+        lstCell.Add(Convert.ToString(frmTest.dgvData.Rows(frmTest.dgvData.Rows.Count - 1).Cells(2).Value))
         Return String.Join(",", lstCell.ToArray())
     End Function
 
